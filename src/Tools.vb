@@ -121,6 +121,11 @@ Public Module Tools
     Const Text_Err_Msg As Integer = 1103
     Const Text_Private_Err_Msg As Integer = Text_Err_Msg + 1
 
+    ''' <summary>
+    ''' The message texts, Messages.resx, embedded in this library.
+    ''' </summary>
+    Private ReadOnly MessageTexts As New Resources.ResourceManager("CalBase.Messages", GetType(Tools).Assembly)
+
     ' all following settings are used to get environment variables
     ' values are returned as strings
 
@@ -177,10 +182,10 @@ Public Module Tools
             ' A missing file returns Encoding.Default, the system ANSI code page, and not UTF-8.
             If File.Exists(strFileName) Then
                 Try
-                    ' FileMode.Open without a FileAccess argument asks for read/write access. A
-                    ' read-only or locked file therefore goes to the outer Catch and returns
-                    ' Encoding.Default.
-                    objStream = New System.IO.FileStream(strFileName, FileMode.Open)
+                    ' The file is opened for reading only, so a read-only file or one that others
+                    ' hold open for reading is read too. A file locked against reading goes to the
+                    ' outer Catch and returns Encoding.Default.
+                    objStream = New System.IO.FileStream(strFileName, FileMode.Open, FileAccess.Read)
                     Try
 
                         objStreamReader = New StreamReader(objStream, Encoding.ASCII)
@@ -302,7 +307,7 @@ Public Module Tools
         lov = New OSVERSIONINFO
         ' The size field must be set before the call. If GetVersionEx rejects it, the call returns
         ' 0 and the result is -1 with "no version info available".
-        lov.dwOSVersionInfoSize = CInt(Len(lov))
+        lov.dwOSVersionInfoSize = System.Runtime.InteropServices.Marshal.SizeOf(lov)
         If GetVersionEx(lov) = 0 Then
             getWinVersion = -1
             strVer = strRet
@@ -382,14 +387,27 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' Retrieve a resource string by using the SAP RFC Library (class does not exist in SAP NCo Library)
+    ''' Retrieve a resource string from the text table Messages.resx of this library and put each
+    ''' Info item, in order, into its placeholder %s1, %s2, ...
     ''' </summary>
     ''' <param name="ResourceNo"></param>
     ''' <param name="Info"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function GetMessageText(ByRef ResourceNo As Integer, ParamArray Info() As Object) As String
-        Return "<text missing>"
+        Dim lstrText As String
+        Dim lintPos As Integer
+        Dim lintLen As Integer
+
+        lstrText = MessageTexts.GetString(CStr(ResourceNo))
+        If lstrText Is Nothing Then Return "<text missing>"
+        For i As Short = 0 To CShort(UBound(Info))
+            lintPos = FindPlaceHolder(lstrText, CShort(i + 1), lintLen)
+            If lintPos > 0 Then
+                lstrText = Left(lstrText, lintPos - 1) & CStr(Info(i)) & Mid(lstrText, lintPos + lintLen)
+            End If
+        Next
+        Return lstrText
     End Function
 
     ''' <summary>
@@ -420,7 +438,14 @@ L0:
     End Function
 
     Public Function GetTextFromControl(ByRef ctlTextSource As Object) As String
-        Return "not yet implemented"
+        ' Labels, frames, buttons, tab strips, list views and toolbars are Controls; menu and
+        ' toolbar entries are ToolStripItems. Anything else gives "".
+        If TypeOf ctlTextSource Is System.Windows.Forms.Control Then
+            Return CType(ctlTextSource, System.Windows.Forms.Control).Text
+        ElseIf TypeOf ctlTextSource Is System.Windows.Forms.ToolStripItem Then
+            Return CType(ctlTextSource, System.Windows.Forms.ToolStripItem).Text
+        End If
+        Return ""
     End Function
 
 End Module

@@ -90,6 +90,9 @@ Public Class UITools
 
         If Not IsNothing(objComboBox) Then
             objItem = objComboBox.Items(lngIndex)
+            If TypeOf objItem Is ListBoxItem Then
+                CType(objItem, ListBoxItem).ItemData = CInt(strData)
+            End If
         End If
     End Sub
 

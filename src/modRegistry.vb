@@ -22,9 +22,10 @@ Public Module modRegistry
 
         ' The key is opened read-only.
         objRegKey = Registry.CurrentUser.OpenSubKey(HKEY_SAP & AppName & "\" & section, False)
-        If objRegKey Is Nothing Then
-            ' Defaults apply only when the section key is missing. They depend on ValueName, not
-            ' section: "False" for the online recurrence and simulation names, "" for all others.
+        If objRegKey Is Nothing OrElse objRegKey.GetValue(ValueName) Is Nothing Then
+            ' Defaults apply when the section key or the value is missing. They depend on
+            ' ValueName, not section: "False" for the online recurrence and simulation names, ""
+            ' for all others.
             Select Case ValueName
                 Case REG_ONLINERECURR
                     Return "False"
@@ -42,8 +43,6 @@ Public Module modRegistry
                     Return ""
             End Select
         End If
-        ' If the key exists but the value does not, GetValue gives Nothing and the caller receives
-        ' Nothing, not the defaults above.
         Result = CStr(objRegKey.GetValue(ValueName))
         Return Result
     End Function
@@ -53,10 +52,8 @@ Public Module modRegistry
 
         Dim objRegKey As RegistryKey
 
-        ' The key is never created here. If the section key is absent the save does nothing and
-        ' reports nothing.
-        objRegKey = Registry.CurrentUser.OpenSubKey(HKEY_SAP & AppName & "\" & section, True)
-        If objRegKey Is Nothing Then Return
+        ' The section key is opened for writing, and created when it is missing.
+        objRegKey = Registry.CurrentUser.CreateSubKey(HKEY_SAP & AppName & "\" & section)
 
         objRegKey.SetValue(ValueName, ValueData)
         Return
