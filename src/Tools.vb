@@ -141,6 +141,11 @@ Public Module Tools
 
         lstrValue = Space(TMP_FNAME_BUFSIZE)
         lintLen = GetEnvironmentVariable(strName, lstrValue, TMP_FNAME_BUFSIZE - 1)
+        ' A longer value returns the size it needs, and is read again into a buffer of that size.
+        If lintLen >= TMP_FNAME_BUFSIZE - 1 Then
+            lstrValue = Space(lintLen)
+            lintLen = GetEnvironmentVariable(strName, lstrValue, lintLen)
+        End If
         ' A return of 0 (variable missing or empty) yields "". For example, a value "C:\T" returns
         ' 4 and Left keeps those 4 characters.
         If lintLen > 0 Then

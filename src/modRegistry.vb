@@ -23,6 +23,7 @@ Public Module modRegistry
         ' The key is opened read-only.
         objRegKey = Registry.CurrentUser.OpenSubKey(HKEY_SAP & AppName & "\" & section, False)
         If objRegKey Is Nothing OrElse objRegKey.GetValue(ValueName) Is Nothing Then
+            If objRegKey IsNot Nothing Then objRegKey.Close()
             ' Defaults apply when the section key or the value is missing. They depend on
             ' ValueName, not section: "False" for the online recurrence and simulation names, ""
             ' for all others.
@@ -44,6 +45,7 @@ Public Module modRegistry
             End Select
         End If
         Result = CStr(objRegKey.GetValue(ValueName))
+        objRegKey.Close()
         Return Result
     End Function
 
@@ -56,6 +58,7 @@ Public Module modRegistry
         objRegKey = Registry.CurrentUser.CreateSubKey(HKEY_SAP & AppName & "\" & section)
 
         objRegKey.SetValue(ValueName, ValueData)
+        objRegKey.Close()
         Return
     End Sub
 
@@ -81,6 +84,7 @@ Public Module modRegistry
                 ' The error is reported and the function still returns "".
                 ErrorHandler.sapError(ex, MODULE_NAME, "GetAppPath")
             End Try
+            lobjRegKey.Close()
         End If
 
     End Function
@@ -103,12 +107,13 @@ Public Module modRegistry
             ' and returns False.
             lobjRegKey = Registry.LocalMachine.OpenSubKey(APP_PATH & "\" & pstrExe, True)
             If lobjRegKey Is Nothing Then
-                ' The key returned by CreateSubKey is discarded, so the new key is opened again
+                ' The key returned by CreateSubKey is closed, and the new key is opened again
                 ' with write access.
-                Registry.LocalMachine.CreateSubKey(APP_PATH & "\" & pstrExe)
+                Registry.LocalMachine.CreateSubKey(APP_PATH & "\" & pstrExe).Close()
                 lobjRegKey = Registry.LocalMachine.OpenSubKey(APP_PATH & "\" & pstrExe, True)
             End If
             lobjRegKey.SetValue("Path", pstrPath)
+            lobjRegKey.Close()
         Catch ex As Exception
             SetAppPath = False
             ErrorHandler.sapError(ex, MODULE_NAME, "SetAppPath")

@@ -15,6 +15,9 @@ Public Class NativeTests
         Assert.Equal("C:\T", Environment.GetEnvironmentVariable("CALBASE_TEST"))
         Assert.Equal("", Tools.GetEnvVar(""))
         Assert.False(Tools.SetEnvVar("", "x"))
+        Dim strLong As String = New String("p"c, 300)
+        Assert.True(Tools.SetEnvVar("CALBASE_TEST", strLong))
+        Assert.Equal(strLong, Tools.GetEnvVar("CALBASE_TEST"))
     End Sub
 
     <Fact>
