@@ -10,11 +10,11 @@ Public Class UITools
 
     Public Class ListBoxItem
         Private mstrItemString As String
-        Private mstrItemData As Int32
+        Private mintItemData As Int32
 
         Public Sub New(strItemString As String, strItemData As Int32)
             mstrItemString = strItemString
-            mstrItemData = strItemData
+            mintItemData = strItemData
         End Sub
 
         Public Property ItemString As String
@@ -28,10 +28,10 @@ Public Class UITools
 
         Public Property ItemData As Int32
             Get
-                Return mstrItemData
+                Return mintItemData
             End Get
             Set(value As Int32)
-                mstrItemData = value
+                mintItemData = value
             End Set
         End Property
 
