@@ -177,7 +177,6 @@ Public Module Tools
         Dim objStreamReader As StreamReader = Nothing
         Dim strEncoding As String
         Dim strStart As String
-        Const MODULE_NAME As String = "Tools"
         Const PROCEDURE_NAME As String = "GetEncoding"
         ' initialize return by declaration
         GetEncoding = Encoding.Default
@@ -303,7 +302,7 @@ Public Module Tools
     ''' <returns>the platform version, is 1 = win95/98, 2 = winNT</returns>
     ''' <remarks></remarks>
     Public Function getWinVersion(Optional ByRef strVer As String = "") As Integer
-        On Error GoTo L0
+        On Error GoTo ErrHandler
 
         Dim strRet As String
         Dim lov As OSVERSIONINFO
@@ -331,7 +330,7 @@ Public Module Tools
         strVer = strRet
         Exit Function
 ' On error a message box is shown and the function returns 0.
-L0:
+ErrHandler:
         Call showErr()
         Exit Function
     End Function
@@ -345,9 +344,8 @@ L0:
     ''' <remarks></remarks>
     Public Function makeTmpFileName(Optional ByRef strPFix As String = TMP_FNAME_PREFIX,
              Optional ByRef strTmpDirName As String = "") As String
-        On Error GoTo L0
+        On Error GoTo ErrHandler
 
-        Dim lintRet As Integer
         Dim lstrBuf As String
 
         makeTmpFileName = ""
@@ -357,12 +355,12 @@ L0:
 
         lstrBuf = Space(TMP_FNAME_BUFSIZE)
         ' The API uses at most the first three prefix characters, giving names like SAP1A2B.tmp.
-        lintRet = GetTempFileName(strTmpDirName, strPFix, 0, lstrBuf)
+        GetTempFileName(strTmpDirName, strPFix, 0, lstrBuf)
         ' If no terminating null is found, Left gets -1 and raises. The handler then shows a
         ' message and returns "".
         makeTmpFileName = Left(lstrBuf, (InStr(lstrBuf, vbNullChar) - 1))
         Exit Function
-L0:
+ErrHandler:
         Call showErr()
         makeTmpFileName = ""
         Exit Function
