@@ -22,8 +22,12 @@ Public Module modRegistry
 
         ' The key is opened read-only.
         objRegKey = Registry.CurrentUser.OpenSubKey(HKEY_SAP & AppName & "\" & section, False)
-        If objRegKey Is Nothing OrElse objRegKey.GetValue(ValueName) Is Nothing Then
-            If objRegKey IsNot Nothing Then objRegKey.Close()
+        Result = Nothing
+        If objRegKey IsNot Nothing Then
+            Result = CStr(objRegKey.GetValue(ValueName))
+            objRegKey.Close()
+        End If
+        If Result Is Nothing Then
             ' Defaults apply when the section key or the value is missing. They depend on
             ' ValueName, not section: "False" for the online recurrence and simulation names, ""
             ' for all others.
@@ -44,8 +48,6 @@ Public Module modRegistry
                     Return ""
             End Select
         End If
-        Result = CStr(objRegKey.GetValue(ValueName))
-        objRegKey.Close()
         Return Result
     End Function
 
